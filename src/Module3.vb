@@ -1,0 +1,33 @@
+Imports System.Net
+Imports System.IO
+Module Module3
+    '--获取百度跳转后的真实地址
+    Public Function GetBaiDuRealUrl(ByVal originalAddress As String) As String
+        Dim realAddress As String = "FALSE"
+        ' Any failure leaves "FALSE". ResponseUri is the address after the redirects
+        ' HttpWebRequest follows.
+        On Error Resume Next
+        Dim req As HttpWebRequest = WebRequest.Create(originalAddress)
+		' Milliseconds: gives up after 8 seconds.
+		req.Timeout=8000
+        Dim res As HttpWebResponse = req.GetResponse
+        realAddress = res.ResponseUri.ToString
+        res.Close()
+        req.Abort()
+        Return realAddress
+    End Function
+	'获取网页文本
+    Public Function GetUrlTxt(ByVal URL As String) As String
+        ' No timeout or error handling here, so a bad URL throws to the caller.
+        Dim request As HttpWebRequest = WebRequest.Create(URL)
+        request.Method = "GET"
+        Dim response As WebResponse = request.GetResponse()
+        Dim responseStream As Stream = response.GetResponseStream()
+        Dim reader As New StreamReader(responseStream)
+        Dim html As String = reader.ReadToEnd
+        reader.Close()
+        Return html
+    End Function
+    
+    
+End Module
