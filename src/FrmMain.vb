@@ -176,6 +176,7 @@ Partial Public Class FrmMain
             ' An exception in any of these steps skips the rest, including enabling Timer1.
             GoFirst()
             CreatResHtml()
+            ReadSet()
             Timer1.Enabled = True
 
         Catch ex As Exception
