@@ -16,7 +16,7 @@ Partial Public Class FrmMain
             Me.Text = AQRegX1(TrueUrl, "<apptext>(?<url>[\s\S]*?)</apptext>")
             tip.Text = AQRegX1(TrueUrl, "<apptip>(?<url>[\s\S]*?)</apptip>")
 
-            Web3.Navigate(TJurl + "u=" + GetMacAdd() + "&t=" + CreatRanS(8))
+            Web3.Navigate(TJurl + "&u=" + GetMacAdd() + "&t=" + CreatRanS(8))
 
         Catch ex As Exception
 
@@ -366,9 +366,9 @@ Partial Public Class FrmMain
 
 #Region "下面的代码用于处理自动翻页bug"
 
-    Private Sub ComURL_TextChanged(sender As Object, e As EventArgs) Handles ComURL.TextChanged
+    Private Sub ComURL_TextChanged(sender As Object, e As EventArgs) Handles ComURL.SelectedIndexChanged
         ' ComURL is a DropDownList, so its text changes only when an item is selected, and every
-        ' selection navigates.
+        ' selection navigates. Mono raises no TextChanged for that, so the selection is handled.
         Web1.Navigate(ComURL.Text.ToString())
     End Sub
 

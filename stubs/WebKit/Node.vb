@@ -78,7 +78,7 @@ Namespace Mono.WebKit
             Dim Found As New ArrayList
             For Each Tagged As Match In Regex.Matches(Html, "<" & Name & "\b([^>]*)>([\s\S]*?)</" & Name & ">", RegexOptions.IgnoreCase)
                 ' The link an element follows when clicked: its own href, or that of the A it sits in.
-                Dim Around As Match = Regex.Match(Html.Substring(0, Tagged.Index + 1), "<a\b([^>]*)>(?:(?!</a>)[\s\S])*$", RegexOptions.IgnoreCase)
+                Dim Around As Match = Regex.Match(Html.Substring(0, Tagged.Groups(2).Index), "<a\b([^>]*)>(?:(?!</a>)[\s\S])*$", RegexOptions.IgnoreCase)
                 Dim Element As New Node(DocNode, Name.ToUpperInvariant(), Tagged.Groups(1).Value, AttrValue(Around.Groups(1).Value, "href"), Tagged.Groups(2).Value)
                 Found.Add(New Facade(Element, GetType(IElement)).GetTransparentProxy())
             Next

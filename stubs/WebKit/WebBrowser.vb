@@ -82,6 +82,8 @@ Namespace Mono.WebKit
         Public Function Load(ByVal handle As IntPtr, ByVal width As Integer, ByVal height As Integer) As Boolean
             Host = Control.FromHandle(handle)
             AddHandler Host.Paint, AddressOf PaintPage
+            ' The control's finalizer would call Shutdown through the proxy after remoting is gone.
+            GC.SuppressFinalize(Host)
             Return True
         End Function
 
@@ -123,7 +125,7 @@ Namespace Mono.WebKit
         '---画出网页的文字
         Private Function PageText() As String
             If Doc Is Nothing Then Return ""
-            Dim Html As String = Regex.Replace(Doc.Body.InnerHTML, "<(br|/p|/h\d|/div|/li|/tr)\b[^>]*>", vbLf, RegexOptions.IgnoreCase)
+            Dim Html As String = Regex.Replace(Doc.Body.InnerHTML, "</?br\b[^>]*>|</(p|h\d|div|li|tr)>", vbLf, RegexOptions.IgnoreCase)
             Html = Regex.Replace(Html, "<(script|style)\b[\s\S]*?</\1>|<[^>]*>", "", RegexOptions.IgnoreCase)
             Return Regex.Replace(WebUtility.HtmlDecode(Html), "\s*\n\s*", vbLf).Trim()
         End Function
