@@ -114,9 +114,7 @@ Namespace Mono.WebKit
             If Ticket <> LastGo OrElse Host.IsDisposed Then Exit Sub
             Doc = New Node(Me, url, Html)
             ScrollY = 0
-            RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(url))
-            RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs(url))
-            Host.Invalidate()
+            Announce(url)
             ' Mono never raises DocumentTitleChanged; IE does once the page is in.
             Dim OnTitle As MethodInfo = GetType(System.Windows.Forms.WebBrowser).GetMethod("OnDocumentTitleChanged", BindingFlags.Instance Or BindingFlags.NonPublic)
             OnTitle.Invoke(Host, New Object() {EventArgs.Empty})
@@ -144,6 +142,19 @@ Namespace Mono.WebKit
         Public Sub ScrollTo(ByVal x As Integer, ByVal y As Integer)
             ScrollY = Math.Max(0, Math.Min(y, TextHeight() - Host.Height))
             Host.Invalidate()
+        End Sub
+
+        Private Sub Announce(ByVal url As String)
+            RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(url))
+            RaiseEvent LoadFinished(Me, New LoadFinishedEventArgs(url))
+            Host.Invalidate()
+        End Sub
+
+        ' Mono's control calls Refresh, and so Reload, whenever its Enabled changes (behind every
+        ' message box), and forgets its document until a load finishes. A reload would drop what the
+        ' program wrote into the page, so the page in hand is announced again.
+        Public Sub Reload(ByVal opt As ReloadOption)
+            If Doc IsNot Nothing Then Announce(Doc.Url)
         End Sub
 
         Public Sub Resize(ByVal width As Integer, ByVal height As Integer)
