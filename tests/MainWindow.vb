@@ -12,6 +12,10 @@ Friend Module MainWindow
         Dim Failure As Exception = Nothing
         Dim Ui As New Thread(Sub()
                                  Try
+                                     ' Under dotnet test the program's folder is the SDK's test host; its files go beside the tests.
+                                     Dim Here As String = AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c)
+                                     FileSetPath = FileSetPath.Replace(Application.StartupPath, Here)
+                                     FileResHtmlPath = FileResHtmlPath.Replace(Application.StartupPath, Here)
                                      Dim Config As String = Path.GetDirectoryName(FileSetPath.Replace("\", "/"))
                                      If Directory.Exists(Config) Then Directory.Delete(Config, True)
                                      If SavedNumber IsNot Nothing Then
