@@ -4,16 +4,8 @@
 ' </auto-generated>
 '------------------------------------------------------------------------------
 
-Option Strict On
-Option Explicit On
-
 Namespace My
 
-    'NOTE: 此文件是自动生成的；请勿直接进行修改。若要更改，
-    ' 或者如果你在此文件中遇到生成错误，请转至项目设计器
-    ' (转至“项目属性”或在解决方案资源管理器中双击“我的项目”节点)，
-    ' 然后在“应用程序”选项卡中进行更改。
-    '
     Partial Friend Class MyApplication
 
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
