@@ -6,7 +6,7 @@
 set -e
 STUBS=$(cd "$(dirname "$0")" && pwd)
 ROOT=$(dirname "$STUBS")
-for project in src stubs/WebKit stubs/Server $( [ -d "$ROOT/tests" ] && echo tests ); do dotnet build "$ROOT/$project" -nologo -v q; done
+for project in src stubs/WebKit stubs/Server tests; do dotnet build "$ROOT/$project" -nologo -v q; done
 export STUB_WORK=$(mktemp -d /tmp/urlchecker-stubs.XXXXXX)
 openssl req -x509 -newkey rsa:2048 -nodes -days 30 -subj "/CN=UrlChecker stand-in CA" \
   -keyout "$STUB_WORK/ca.key" -out "$STUB_WORK/ca.crt" 2>/dev/null
@@ -18,7 +18,7 @@ QUERY=${1:-天气}
 mono "$STUBS/Server/bin/Debug/net48/SearchServer.exe" "$PORT" "$QUERY" "$STUBS/Server" "$STUB_WORK" > "$STUB_WORK/server.log" 2>&1 &
 SERVER=$!
 trap 'kill $SERVER' EXIT
-until grep -q ready "$STUB_WORK/server.log"; do sleep 0.2; done
+until grep -q ready "$STUB_WORK/server.log"; do kill -0 $SERVER; sleep 0.2; done
 export http_proxy=http://127.0.0.1:$PORT MONO_BROWSER_ENGINE=webkit MONO_IOMAP=all PATH=$STUBS/bin:$PATH
 if [ "$1" = test ]; then
   dotnet test "$ROOT/tests" --no-build -nologo
