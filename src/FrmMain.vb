@@ -9,8 +9,8 @@ Partial Public Class FrmMain
     Delegate Sub myInvokes(ByVal Arg As String)
 
     Public Sub GetAppTh()
-        ' If the fetch or parsing fails, the title and tip keep their designer values and the Web3
-        ' navigation is skipped.
+        ' If the fetch fails, the title and tip keep their designer values and the Web3 navigation is
+        ' skipped; a tag the page lacks leaves its text empty.
         Try
             Dim TrueUrl = GetUrlTxt("https://appinfo.example/settings/info.html")
             Me.Text = AQRegX1(TrueUrl, "<apptext>(?<url>[\s\S]*?)</apptext>")
@@ -323,7 +323,7 @@ Partial Public Class FrmMain
             Exit Sub
         End If
         Select Case WebSiteN
-            Case "sougou"
+            Case "sogou"
                 If AllowCheck And AutoCheck Then
                     ButCk.PerformClick()
                 End If
@@ -339,7 +339,7 @@ Partial Public Class FrmMain
             Exit Sub
         End If
         Select Case WebSiteN
-            Case "sougou"
+            Case "sogou"
 
                 Exit Sub
             Case Else

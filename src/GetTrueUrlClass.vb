@@ -27,29 +27,34 @@ Public Class GetTrueUrlClass
 				Dim Utext As String=matchx.Groups("text").Value  '标题
 				Dim Uurl1 As String=matchx.Groups("url").Value  '网址
 				Dim yssite As String=WebSiteN
-				Select Case yssite
-					Case "360"
-						'360获得真实地址的方式
-						If InStr(Uurl1,"so.com")>0 Then
+				Try
+					Select Case yssite
+						Case "360"
+							'360获得真实地址的方式
+							If InStr(Uurl1,"so.com")>0 Then
+								Uurl1=GetUrlTxt(Uurl1) '获取地址内容
+								Dim RegStr As String="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
+								Uurl1=AQRegX1(Uurl1,RegStr)
+							End If
+						Case "sogou"
+							'搜狗真实地址
+							Dim RegStr As String= "<a[^>]*?href=(['""]?)(?<url>[^'""" & "\s>]+)\1[^>]*>(?<text>(?:(?!</?a\b).)*)</a>"
+							Dim CollectList2 As MatchCollection = Regex.Matches(Uurl1,RegStr)
+							For Each matchx2 As Match In CollectList2
+								Uurl1=matchx2.Groups("url").Value  '网址
+								Utext=matchx2.Groups("text").Value  '标题
+							Next
+							'------以上可能获得地址中包含HTML标记
 							Uurl1=GetUrlTxt(Uurl1) '获取地址内容
-							Dim RegStr As String="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
+							RegStr="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
 							Uurl1=AQRegX1(Uurl1,RegStr)
-						End If
-					Case "sogou"
-						'搜狗真实地址
-						Dim RegStr As String= "<a[^>]*?href=(['""]?)(?<url>[^'""" & "\s>]+)\1[^>]*>(?<text>(?:(?!</?a\b).)*)</a>"
-						Dim CollectList2 As MatchCollection = Regex.Matches(Uurl1,RegStr)
-						For Each matchx2 As Match In CollectList2
-							Uurl1=matchx2.Groups("url").Value  '网址
-							Utext=matchx2.Groups("text").Value  '标题
-						Next
-						'------以上可能获得地址中包含HTML标记
-						Uurl1=GetUrlTxt(Uurl1) '获取地址内容
-						RegStr="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
-						Uurl1=AQRegX1(Uurl1,RegStr)
-					Case Else
+						Case Else
 						
-				End Select
+					End Select
+				Catch ex As Exception
+					' A link whose page cannot be fetched is dead: it is left out and the next link is checked.
+					Continue For
+				End Try
 				'------------------
 				Dim topnu1 As String=GetBaiDuRealUrl(Uurl1)
 				Dim TrueResult As Boolean

@@ -24,9 +24,14 @@ Module Module3
         Dim response As WebResponse = request.GetResponse()
         Dim responseStream As Stream = response.GetResponseStream()
         Dim reader As New StreamReader(responseStream)
-        Dim html As String = reader.ReadToEnd
-        reader.Close()
-        Return html
+        Try
+            Dim html As String = reader.ReadToEnd
+            Return html
+        Finally
+            ' Closing the reader closes the response stream and frees the connection, even when the
+            ' read fails partway.
+            reader.Close()
+        End Try
     End Function
     
     

@@ -12,8 +12,9 @@ Module Module4
 				rescount +=1
 				Res1=match.Groups("url").Value
 			Next
+			If rescount=0 Then Res1=""
 		Catch ex As Exception
-			Res1=ex.Message
+			Res1=""
 		End Try 
         Return Res1
     End Function

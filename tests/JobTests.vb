@@ -23,6 +23,7 @@ Public Class JobTests
                            WaitFor(Function() Main.Text = "UrlChecker 搜索结果筛选（本机设置页）")
                            Assert.Equal("设置来自本机的设置页", Main.tip.Text)
                            WaitFor(Function() File.Exists(Path.Combine(StubWork, "stats.log")) AndAlso File.ReadAllText(Path.Combine(StubWork, "stats.log")).Contains("?a=gfilter&v=1.1&u=&t="))
+                           Assert.Equal("", AQRegX1("<html><body></body></html>", "<apptext>(?<url>[\s\S]*?)</apptext>"))
                        End Sub)
     End Sub
 
@@ -60,6 +61,18 @@ Public Class JobTests
                            Assert.Contains("[6].<a href=""http://travel.example/hangzhou-weather""", ResultFile())
                            Assert.Equal("6", File.ReadAllText(FileSetPath).Trim())
                            Assert.True(Main.ButCk.Enabled)
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CheckGoesOnPastALinkWhosePageCannotBeFetched()
+        WithMainWindow(Sub(Main)
+                           AutoClickNextP = False
+                           WebSiteN = "360"
+                           Main.MyCheckRes("<h3 class=""res-title""><a href=""http://gone.so.com/link?m=0"">gone</a></h3>" &
+                                           "<h3 class=""res-title""><a href=""https://www.so.com/link?m=0"">live</a></h3>", WebSiteN)
+                           WaitFor(Function() Main.TSta1.Text = "That is OK.")
+                           Assert.Contains("[1].<a href=""http://weather.example/beijing"" target='_blank'>live</a>", Main.Web2.Document.Body.InnerHtml)
                        End Sub)
     End Sub
 

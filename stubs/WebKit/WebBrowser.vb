@@ -151,10 +151,11 @@ Namespace Mono.WebKit
         End Sub
 
         ' Mono's control calls Refresh, and so Reload, whenever its Enabled changes (behind every
-        ' message box), and forgets its document until a load finishes. A reload would drop what the
-        ' program wrote into the page, so the page in hand is announced again.
+        ' message box), and forgets its document until a load finishes. IE reloads nothing there, and a
+        ' reload would drop what the program wrote into the page, so the page in hand is handed back
+        ' as it is, with no second DocumentCompleted.
         Public Sub Reload(ByVal opt As ReloadOption)
-            If Doc IsNot Nothing Then Announce(Doc.Url)
+            If Doc IsNot Nothing Then GetType(WebBrowserBase).GetField("documentReady", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Host, True)
         End Sub
 
         Public Sub Resize(ByVal width As Integer, ByVal height As Integer)
