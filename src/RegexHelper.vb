@@ -1,5 +1,5 @@
 Imports System.Text.RegularExpressions
-Module Module4
+Module RegexHelper
 	'--正则匹配，返回最后一个url分组
     Public Function AQRegX1(ByVal Txt As String,ByVal Regx As String)
         Dim Res1 As String = "Match Results"

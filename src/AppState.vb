@@ -3,7 +3,7 @@ Imports System.IO
 ''' <summary>
 ''' Shared state for the whole app; the TT counters are read elsewhere to show progress.
 ''' </summary>
-Module Module2
+Module AppState
 	'---------------------
 	Public WebSiteN As String = "baidu"		'批量搜索网站-baidu-sogou-360-Google
 	Public TTc0 As Integer=0		'当前操作步骤

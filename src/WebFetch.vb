@@ -1,6 +1,6 @@
 Imports System.Net
 Imports System.IO
-Module Module3
+Module WebFetch
     '--获取百度跳转后的真实地址
     Public Function GetBaiDuRealUrl(ByVal originalAddress As String) As String
         Dim realAddress As String = "FALSE"

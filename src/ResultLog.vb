@@ -1,4 +1,4 @@
-Module Module5
+Module ResultLog
 	''' <summary>
 	''' txt is inserted as HTML, not text; errors such as an unloaded document are ignored.
 	''' </summary>
