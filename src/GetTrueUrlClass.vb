@@ -24,30 +24,29 @@ Public Class GetTrueUrlClass
 				TTc1 =CollectList.Count
 				TTcc+=1
 				TTc+=1
-				Dim Utext As String=matchx.Groups("text").Value  '标题
-				Dim Uurl1 As String=matchx.Groups("url").Value  '网址
-				Dim yssite As String=WebSiteN
+				Dim LinkText As String=matchx.Groups("text").Value  '标题
+				Dim LinkUrl As String=matchx.Groups("url").Value  '网址
 				Try
-					Select Case yssite
+					Select Case WebSiteN
 						Case "360"
 							'360获得真实地址的方式
-							If InStr(Uurl1,"so.com")>0 Then
-								Uurl1=GetUrlTxt(Uurl1) '获取地址内容
+							If InStr(LinkUrl,"so.com")>0 Then
+								LinkUrl=GetUrlTxt(LinkUrl) '获取地址内容
 								Dim RegStr As String="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
-								Uurl1=AQRegX1(Uurl1,RegStr)
+								LinkUrl=AQRegX1(LinkUrl,RegStr)
 							End If
 						Case "sogou"
 							'搜狗真实地址
 							Dim RegStr As String= "<a[^>]*?href=(['""]?)(?<url>[^'""" & "\s>]+)\1[^>]*>(?<text>(?:(?!</?a\b).)*)</a>"
-							Dim CollectList2 As MatchCollection = Regex.Matches(Uurl1,RegStr)
+							Dim CollectList2 As MatchCollection = Regex.Matches(LinkUrl,RegStr)
 							For Each matchx2 As Match In CollectList2
-								Uurl1=matchx2.Groups("url").Value  '网址
-								Utext=matchx2.Groups("text").Value  '标题
+								LinkUrl=matchx2.Groups("url").Value  '网址
+								LinkText=matchx2.Groups("text").Value  '标题
 							Next
 							'------以上可能获得地址中包含HTML标记
-							Uurl1=GetUrlTxt(Uurl1) '获取地址内容
+							LinkUrl=GetUrlTxt(LinkUrl) '获取地址内容
 							RegStr="<script>window.location.replace\(""(?<url>[^'""""]*)" '获取地址
-							Uurl1=AQRegX1(Uurl1,RegStr)
+							LinkUrl=AQRegX1(LinkUrl,RegStr)
 						Case Else
 						
 					End Select
@@ -56,15 +55,13 @@ Public Class GetTrueUrlClass
 					Continue For
 				End Try
 				'------------------
-				Dim topnu1 As String=GetBaiDuRealUrl(Uurl1)
-				Dim TrueResult As Boolean
-				' "FALSE" is GetBaiDuRealUrl's marker for a link that could not be resolved.
-				If topnu1 <> "FALSE" Then TrueResult =True	Else  TrueResult =False
-				If TrueResult=True Then
+				Dim RealUrl As String=GetRealUrl(LinkUrl)
+				' "FALSE" is GetRealUrl's marker for a link that could not be resolved.
+				If RealUrl <> "FALSE" Then
 					' Same counter ReadSet and WrSet keep in appset.set, so numbering carries on
 					' between sessions.
 					TrueWebN+=1  '真实网址数
-					Dim ostr1 As String="</br>[" & TrueWebN & "]." & "<a href=""" & System.Net.WebUtility.HtmlEncode(topnu1) & """ target='_blank'>" & System.Net.WebUtility.HtmlEncode(Utext) & "</a>"
+					Dim ostr1 As String="</br>[" & TrueWebN & "]." & "<a href=""" & System.Net.WebUtility.HtmlEncode(RealUrl) & """ target='_blank'>" & System.Net.WebUtility.HtmlEncode(LinkText) & "</a>"
 					Ostr+= ostr1
 					'保存结果
 					RaiseEvent DoIng(ostr1)
