@@ -30,10 +30,9 @@ Module AppState
 	Public FileResHtmlPath As String=Application.StartupPath & "\config\reshtml-" & Format(Now(),"yyyy-MM-dd") & ".html"  '结果文件路径
 	
 	'---生成随机码
-    Public Function CreatRanS(ByVal Length As Integer, ByVal ParamArray Arrs() As String) As String
+    Public Function CreateRandomString(ByVal Length As Integer, ByVal ParamArray Arrs() As String) As String
         Dim I As Integer
         Dim Str As String = ""
-        I = 0
         Dim Rdm As System.Random
         Rdm = New System.Random()
 		'生成随机码 
@@ -117,8 +116,7 @@ Module AppState
 		Dim Resreader As StreamReader
 		' Starts as "0", so an empty file sets TrueWebN to 0.
 		Dim CstrReadLine As String=0
-		Dim FileExitsB As Boolean=File.Exists(FileSetPath)
-		If FileExitsB = True Then '存在
+		If File.Exists(FileSetPath) Then '存在
 			Resreader = New StreamReader(FileSetPath,System.Text.Encoding.Default)
 			' Only the last line read is kept as the count, and a non-numeric line throws on the
 			' Integer conversion.
@@ -141,7 +139,7 @@ Module AppState
 		ResWriter = Nothing
 	End sub
 	'---创建结果文件
-	Sub CreatResHtml
+	Sub CreateResHtml
 		Dim NFileI As FileInfo
 		' Both the settings path and the results path are under config, so either check makes that
 		' folder.
@@ -154,9 +152,8 @@ Module AppState
 		'-检查目录 不存在时创建 ，存在时保存
 		If Directory.Exists(NFileI.DirectoryName) = False Then Directory.CreateDirectory(NFileI.DirectoryName)
 		NFileI=Nothing
-		Dim FileExitsB As Boolean=File.Exists(FileResHtmlPath)
 		' The header goes in only when the day's file is new, so each day's file has one header.
-		If FileExitsB=False Then
+		If Not File.Exists(FileResHtmlPath) Then
 			Dim Ostr As String = "欢迎使用搜索结果筛选小工具" & Format(Now(),"yyyy-MM-dd H:mm:ss") & TJstring
             WrResHtml(Ostr)
 		End If
@@ -174,14 +171,13 @@ Module AppState
 	End sub
 
     '---删除文件
-	Sub DeletFiles(ByVal FilePaths As String)
-		Dim FileExitsB As Boolean=File.Exists(FilePaths)
-		If FileExitsB=True Then
-		File.Delete(FilePaths)
+	Sub DeleteFile(ByVal FilePath As String)
+		If File.Exists(FilePath) Then
+		File.Delete(FilePath)
 		' A message box is shown whether or not the file existed.
-		MsgBox("DELETE OK->" & vbCrLf & FilePaths)
+		MsgBox("DELETE OK->" & vbCrLf & FilePath)
 		Else
-		MsgBox("File is NOT Exits->" & vbCrLf & FilePaths)
+		MsgBox("File is NOT Exits->" & vbCrLf & FilePath)
 		End If
 	End Sub
 	'---读取搜索器

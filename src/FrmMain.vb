@@ -16,7 +16,7 @@ Partial Public Class FrmMain
             Me.Text = AQRegX1(TrueUrl, "<apptext>(?<url>[\s\S]*?)</apptext>")
             tip.Text = AQRegX1(TrueUrl, "<apptip>(?<url>[\s\S]*?)</apptip>")
 
-            Web3.Navigate(TJurl + "&u=" + GetMacAdd() + "&t=" + CreatRanS(8))
+            Web3.Navigate(TJurl + "&u=" + GetMacAdd() + "&t=" + CreateRandomString(8))
 
         Catch ex As Exception
 
@@ -175,7 +175,7 @@ Partial Public Class FrmMain
             TSta1.Text = "I am Ready."
             ' An exception in any of these steps skips the rest, including enabling Timer1.
             GoFirst()
-            CreatResHtml()
+            CreateResHtml()
             ReadSet()
             Timer1.Enabled = True
 
@@ -240,11 +240,11 @@ Partial Public Class FrmMain
 
     Private Sub DeleteResHtmlToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeleteResHtmlToolStripMenuItem.Click
         ' No existence check is made here.
-        DeletFiles(FileResHtmlPath)
+        DeleteFile(FileResHtmlPath)
     End Sub
 
     Private Sub DeleteSetToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeleteSetToolStripMenuItem.Click
-        DeletFiles(FileSetPath)
+        DeleteFile(FileSetPath)
         ' TrueWebN is reset together with the settings file.
         TrueWebN = 0
 
