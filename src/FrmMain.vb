@@ -12,9 +12,9 @@ Partial Public Class FrmMain
         ' If the fetch fails, the title and tip keep their designer values and the Web3 navigation is
         ' skipped; a tag the page lacks leaves its text empty.
         Try
-            Dim TrueUrl = GetUrlTxt("https://appinfo.example/settings/info.html")
-            Me.Text = AQRegX1(TrueUrl, "<apptext>(?<url>[\s\S]*?)</apptext>")
-            tip.Text = AQRegX1(TrueUrl, "<apptip>(?<url>[\s\S]*?)</apptip>")
+            Dim InfoHtml = GetUrlTxt("https://appinfo.example/settings/info.html")
+            Me.Text = AQRegX1(InfoHtml, "<apptext>(?<url>[\s\S]*?)</apptext>")
+            tip.Text = AQRegX1(InfoHtml, "<apptip>(?<url>[\s\S]*?)</apptip>")
 
             Web3.Navigate(TJurl + "&u=" + GetMacAdd() + "&t=" + CreateRandomString(8))
 
@@ -40,7 +40,7 @@ Partial Public Class FrmMain
             WrSet()
         End If
         '让页面自动拉到底部
-        Web2.Document.Window.ScrollTo(0, CType(Web2.Document.Body.GetAttribute("scrollHeight"), Integer))
+        Web2.Document.Window.ScrollTo(0, Web2.Document.Body.GetAttribute("scrollHeight"))
         '计算百分比，最大值限制
         TBar1.Minimum = TTc0
         ' The progress bar's Value setter throws unless the value lies between Minimum and
@@ -194,12 +194,10 @@ Partial Public Class FrmMain
     End Sub
 
     Private Sub OpenToolStripMenuItem_Click(sender As Object, e As EventArgs)
-        Dim applpath As String
-        Dim Ccurpid As Integer
-        applpath = Application.StartupPath
-        Ccurpid = Shell("explorer.exe """ & FileResHtmlPath & """", AppWinStyle.NormalNoFocus, False)
-        If Ccurpid <> 0 Then
-            Shell("Taskkill /PID " & Ccurpid, AppWinStyle.Hide, False)
+        Dim ExplorerPid As Integer
+        ExplorerPid = Shell("explorer.exe """ & FileResHtmlPath & """", AppWinStyle.NormalNoFocus, False)
+        If ExplorerPid <> 0 Then
+            Shell("Taskkill /PID " & ExplorerPid, AppWinStyle.Hide, False)
         End If
     End Sub
 
@@ -211,12 +209,10 @@ Partial Public Class FrmMain
     Private Sub HtmlToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HtmlToolStripMenuItem.Click
         Try
             If IO.File.Exists(FileResHtmlPath) Then
-                Dim applpath As String
-                Dim Ccurpid As Integer
-                applpath = Application.StartupPath
-                Ccurpid = Shell("explorer.exe """ & FileResHtmlPath & """", AppWinStyle.NormalNoFocus, False)
-                If Ccurpid <> 0 Then
-                    Shell("Taskkill /PID " & Ccurpid, AppWinStyle.Hide, False)
+                Dim ExplorerPid As Integer
+                ExplorerPid = Shell("explorer.exe """ & FileResHtmlPath & """", AppWinStyle.NormalNoFocus, False)
+                If ExplorerPid <> 0 Then
+                    Shell("Taskkill /PID " & ExplorerPid, AppWinStyle.Hide, False)
                 End If
             Else
                 MsgBox("File is NOT Exits->" & vbCrLf & FileResHtmlPath)
@@ -230,11 +226,11 @@ Partial Public Class FrmMain
 
     Private Sub PathToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PathToolStripMenuItem.Click
         Dim applpath As String
-        Dim Ccurpid As Integer
+        Dim ExplorerPid As Integer
         applpath = Application.StartupPath
-        Ccurpid = Shell("explorer.exe """ & applpath & """", AppWinStyle.NormalNoFocus, False)
-        If Ccurpid <> 0 Then
-            Shell("Taskkill /PID " & Ccurpid, AppWinStyle.Hide, False)
+        ExplorerPid = Shell("explorer.exe """ & applpath & """", AppWinStyle.NormalNoFocus, False)
+        If ExplorerPid <> 0 Then
+            Shell("Taskkill /PID " & ExplorerPid, AppWinStyle.Hide, False)
         End If
     End Sub
 
@@ -277,7 +273,7 @@ Partial Public Class FrmMain
         If InStr(WebURL, "sogou.com") > 0 Then
             WebSiteN = "sogou"
         End If
-        TWebSite.Text = WebSiteN.ToString
+        TWebSite.Text = WebSiteN
 
     End Sub
 
@@ -345,7 +341,7 @@ Partial Public Class FrmMain
             Case Else
                 ' The title can change before the page has finished loading, so the check waits
                 ' for ReadyState Complete.
-                If Web1.ReadyState.ToString = "Complete" Then
+                If Web1.ReadyState = WebBrowserReadyState.Complete Then
                     '等待加载完成之后才能进行下面的步骤
                     If AllowCheck And AutoCheck Then
                         ' PerformClick starts a fresh check of each newly loaded page.
@@ -369,7 +365,7 @@ Partial Public Class FrmMain
     Private Sub ComURL_TextChanged(sender As Object, e As EventArgs) Handles ComURL.SelectedIndexChanged
         ' ComURL is a DropDownList, so its text changes only when an item is selected, and every
         ' selection navigates. Mono raises no TextChanged for that, so the selection is handled.
-        Web1.Navigate(ComURL.Text.ToString())
+        Web1.Navigate(ComURL.Text)
     End Sub
 
 
@@ -421,17 +417,13 @@ Partial Public Class FrmMain
     ''' <param name="e"></param>
     Private Sub 论坛点赞ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 论坛点赞ToolStripMenuItem.Click
         ' The settings page is fetched again on every click.
-        Dim TrueUrl = GetUrlTxt("https://appinfo.example/settings/info.html")
-        Dim turl As String
-        turl = AQRegX1(TrueUrl, "<appdz>(?<url>[\s\S]*?)</appdz>")
-        OpenWebLink(turl)
+        Dim InfoHtml = GetUrlTxt("https://appinfo.example/settings/info.html")
+        OpenWebLink(AQRegX1(InfoHtml, "<appdz>(?<url>[\s\S]*?)</appdz>"))
     End Sub
 
     Private Sub TWebSite_Click(sender As Object, e As EventArgs) Handles TWebSite.Click
-        Dim TrueUrl = GetUrlTxt("https://appinfo.example/settings/info.html")
-        Dim turl As String
-        turl = AQRegX1(TrueUrl, "<appdz>(?<url>[\s\S]*?)</appdz>")
-        OpenWebLink(turl)
+        Dim InfoHtml = GetUrlTxt("https://appinfo.example/settings/info.html")
+        OpenWebLink(AQRegX1(InfoHtml, "<appdz>(?<url>[\s\S]*?)</appdz>"))
     End Sub
 
     Private Sub OpenWebLink(ByVal turl As String)
