@@ -1,7 +1,7 @@
 ' Stand-in for the search engines (baidu, sogou, 360, google), the settings page and the stats address
 ' UrlChecker names: one HTTP proxy on 127.0.0.1 that answers them itself. The program reaches it through
 ' http_proxy; https comes as CONNECT and is answered with a certificate for the asked host, signed by
-' the CA in WORKDIR (made by stubs/server.sh and trusted for Mono alone).
+' the CA in WORKDIR (made by stubs/run.sh and trusted for Mono alone).
 ' Results come from results.tsv; the settings page is info.html; stats calls go to WORKDIR/stats.log.
 ' Usage: mono SearchServer.exe PORT QUERY DATADIR WORKDIR
 Imports System.IO
