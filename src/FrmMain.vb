@@ -415,13 +415,8 @@ Partial Public Class FrmMain
     ''' </summary>
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
-    Private Sub 论坛点赞ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 论坛点赞ToolStripMenuItem.Click
+    Private Sub 论坛点赞ToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles 论坛点赞ToolStripMenuItem.Click, TWebSite.Click
         ' The settings page is fetched again on every click.
-        Dim InfoHtml = GetUrlTxt("https://appinfo.example/settings/info.html")
-        OpenWebLink(AQRegX1(InfoHtml, "<appdz>(?<url>[\s\S]*?)</appdz>"))
-    End Sub
-
-    Private Sub TWebSite_Click(sender As Object, e As EventArgs) Handles TWebSite.Click
         Dim InfoHtml = GetUrlTxt("https://appinfo.example/settings/info.html")
         OpenWebLink(AQRegX1(InfoHtml, "<appdz>(?<url>[\s\S]*?)</appdz>"))
     End Sub
