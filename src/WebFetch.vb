@@ -1,7 +1,7 @@
 Imports System.Net
 Imports System.IO
 Module WebFetch
-    '--获取百度跳转后的真实地址
+    '--获取跳转后的真实地址
     Public Function GetRealUrl(ByVal originalAddress As String) As String
         Dim realAddress As String = "FALSE"
         ' Any failure leaves "FALSE". ResponseUri is the address after the redirects
